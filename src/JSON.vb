@@ -35,6 +35,32 @@ Public Enum JsonSerializationTypes
     All = 3
 End Enum
 ''' <summary>
+''' Selects which property sections of a class or property are serialized.
+''' </summary>
+<EditorBrowsable(EditorBrowsableState.Advanced)>
+Public NotInheritable Class JsonSerializationAttribute
+    Inherits Attribute
+
+    Private ReadOnly _jsonSerializationTypes As JsonSerializationTypes
+
+    Public Sub New(jsonSerializationTypes As JsonSerializationTypes)
+        _jsonSerializationTypes = jsonSerializationTypes
+    End Sub
+
+    Public ReadOnly Property JsonSerializationTypes As JsonSerializationTypes
+        Get
+            Return _jsonSerializationTypes
+        End Get
+    End Property
+End Class
+''' <summary>
+''' Marks a class or property that is never serialized.
+''' </summary>
+<EditorBrowsable(EditorBrowsableState.Advanced)>
+Public NotInheritable Class JsonHideAttribute
+    Inherits Attribute
+End Class
+''' <summary>
 ''' A lista da estrutura  TipoPropriedade dizem para o Serializer a maneira em que uma propriedade é processada. Note que alguns tipos não podem ser serializados por completo.
 ''' </summary>
 ''' <remarks>Os ToString() de todas as coleções são serializadas. Os objetos fracamente tipados (Variant ou objetos individuais) são serializados com seu tipo e valor.</remarks>

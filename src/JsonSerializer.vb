@@ -728,7 +728,7 @@ Partial Public Class JsonSerializer
         If target Is Nothing OrElse source Is Nothing Then Exit Sub
 
         ' Get serialzation converter root target IDictionary
-        Dim serializationConverter = SerializationConverter.GetSerializationConverter(target.GetType())
+        Dim serializationConverter As SerializationConverter = SerializationConverter.GetSerializationConverter(target.GetType())
         DeserializeItem(source, serializationConverter, target)
     End Sub
 

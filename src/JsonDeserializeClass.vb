@@ -1,0 +1,27 @@
+Partial Public Class JsonSerializer
+
+    ''' <summary>
+    ''' Fills the properties of an object from its parsed members. Keys match property names
+    ''' ignoring case, and keys with no property are skipped. Each value starts from the
+    ''' property's current value and is written back where the property can be written.
+    ''' </summary>
+    Private Sub DeserializeClass(source As Dictionary(Of String, ParseItem), classConverter As SerializationConverter, target As Object)
+        For Each kvp As KeyValuePair(Of String, ParseItem) In source
+            Dim [property] As System.Reflection.PropertyInfo = classConverter(kvp.Key)
+            If [property] Is Nothing Then Continue For
+
+            Dim sc As SerializationConverter = SerializationConverter.GetSerializationConverter([property].PropertyType)
+            Dim value As Object = Nothing
+            If [property].CanRead Then value = [property].GetValue(target, Nothing)
+
+            DeserializeItem(kvp.Value, sc, value)
+
+            If [property].CanWrite Then
+                ' ConvertFrom gives an enum back as a boxed Integer.
+                If value IsNot Nothing AndAlso [property].PropertyType.IsEnum Then value = [Enum].ToObject([property].PropertyType, value)
+                [property].SetValue(target, value, Nothing)
+            End If
+        Next
+    End Sub
+
+End Class
