@@ -16,11 +16,8 @@ Partial Public Class JsonSerializer
 
             DeserializeItem(kvp.Value, sc, value)
 
-            If [property].CanWrite Then
-                ' ConvertFrom gives an enum back as a boxed Integer.
-                If value IsNot Nothing AndAlso [property].PropertyType.IsEnum Then value = [Enum].ToObject([property].PropertyType, value)
-                [property].SetValue(target, value, Nothing)
-            End If
+            ' An enum comes back from ConvertFrom as a boxed Integer, which SetValue accepts.
+            If [property].CanWrite Then [property].SetValue(target, value, Nothing)
         Next
     End Sub
 
