@@ -118,8 +118,8 @@ Public Class ClientFormTests
     Public Sub MinimiseGoesToTheTrayAndDoubleClickRestores()
         Dim form = Start()
 
-        ' The handler acts only once the window is minimised; Mono then keeps reporting the
-        ' state it had before.
+        ' The resize handler acts only when the window is minimised, so a hidden taskbar entry
+        ' shows that it was. Mono's WindowState goes on reporting Normal.
         form.ButtonMinimizar.PerformClick()
         _run.PumpUntil(Function() Not form.ShowInTaskbar)
         Assert.Equal("Running", form.MWV_Icon.BalloonTipText)

@@ -53,8 +53,8 @@ Friend Class FrameServer
 End Class
 
 ''' <summary>
-''' Opens the main form as My.Application does, closes each message box it shows and keeps its
-''' text.
+''' Creates and shows the main form as My.Application's default instance does, closes each
+''' message box it shows and keeps its text.
 ''' </summary>
 Friend Class RunningForm
     Implements IDisposable
@@ -78,9 +78,9 @@ Friend Class RunningForm
         File.WriteAllLines(IniPath, {"[Server]", "Name=" & server, "Port=" & port})
     End Sub
 
-    Public Shared Function Invoke(target As Object, method As String, ParamArray args As Object()) As Object
-        Return target.GetType().GetMethod(method, Flags).Invoke(target, args)
-    End Function
+    Public Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
+        target.GetType().GetMethod(method, Flags).Invoke(target, args)
+    End Sub
 
     Public Sub PumpUntil(condition As Func(Of Boolean))
         Dim deadline As Date = Date.Now.AddSeconds(15)
@@ -104,8 +104,6 @@ Friend Class RunningForm
     Public Sub Dispose() Implements IDisposable.Dispose
         _closer.Dispose()
         Form.Dispose()
-        ' Lets the window system finish with the old window before the next test opens one.
-        Dim until As Date = Date.Now.AddMilliseconds(300)
-        PumpUntil(Function() Date.Now > until)
+        Application.DoEvents()
     End Sub
 End Class
