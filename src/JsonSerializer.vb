@@ -47,7 +47,7 @@ Partial Public Class JsonSerializer
 
 
     ''' <summary>
-    ''' Gets or sets the maximum depth to serialize an object collection
+    ''' Gets or sets the maximum depth to serialize an object collection, or to parse nested JSON
     ''' </summary>
     Public Property MaximumDepth() As Integer
         Get
@@ -444,9 +444,13 @@ Partial Public Class JsonSerializer
 
                 ' Handle escaped characters
                 If previous = "\"c Then
-                    ' Only these escapes are translated. Any other escaped character, u
-                    ' included, adds nothing, and the backslash itself is never kept.
+                    ' Only these escapes are translated. Any other escaped character adds
+                    ' nothing, and the backslash itself is never kept.
                     Select Case current
+                        Case "u"c
+                            ' \u and four hex digits give one UTF-16 code unit.
+                            builder.Append(ChrW(Convert.ToInt32(New String(json, index + 1, 4), 16)))
+                            index += 4
                         Case "n"c
                             builder.Append(ControlChars.Lf)
                         Case "r"c
@@ -494,12 +498,11 @@ Partial Public Class JsonSerializer
         Dim value As String
 
         If builder.Length = 0 Then
-            ' See if we have a null or empty string, if
+            ' See if we have a null string, if
             ' we can have this string null then it is not
             ' a valid JSON request state
-            If String.IsNullOrWhiteSpace(currentValue) Then
-                ' An empty or whitespace-only string value gives Nothing, so "a":"" adds no
-                ' entry at all, the same as an absent key.
+            If currentValue Is Nothing Then
+                ' Nothing is pending. An empty string value, as in "a":"", is still a value.
                 Return Nothing
             Else
                 Return New ParseItem(currentValue)
@@ -552,6 +555,10 @@ Partial Public Class JsonSerializer
         Dim currentValue As String = Nothing
         Dim valueKey As String = Nothing
         Dim arrayCounter As Integer
+
+        ' Nested objects and arrays each add a level. MaximumDepth bounds them as it bounds
+        ' serialization, so deeply nested input cannot exhaust the stack.
+        If depth > _maximumDepth Then Throw New FormatException(String.Format(System.Globalization.CultureInfo.CurrentCulture, "JSON Parse Error: maximum depth exceeded at index {0}.", index))
 
         While index < json.Length
             If IgnoreWhitespace(json, index) Then Exit While
