@@ -132,7 +132,7 @@ Friend NotInheritable Class SerializationConverter
             If TypeOf (attr) Is NonSerializedAttribute Then Return False
             If TypeOf (attr) Is JsonHideAttribute Then Return False
             If TypeOf (attr) Is SerializableAttribute Then searchSerializable = True
-            If TypeOf (attr) Is System.ComponentModel.TypeConverter Then searchSerializable = True
+            If TypeOf (attr) Is System.ComponentModel.TypeConverterAttribute Then searchSerializable = True
             jsonAttribute = TryCast(attr, JsonSerializationAttribute)
             If Not (jsonAttribute Is Nothing) Then
                 outSerializationTypes = jsonAttribute.JsonSerializationTypes
@@ -193,6 +193,8 @@ Friend NotInheritable Class SerializationConverter
             Case SerializeAsType.BaseValue
                 If (TypeOf (value) Is String) Then
                     builder.Append(CType(value, String))
+                ElseIf (TypeOf (value) Is Char) Then
+                    BuildString(CStr(value), builder)
                 ElseIf (TypeOf (value) Is Boolean) Then
                     If (CType(value, Boolean)) Then
                         builder.Append("true")
@@ -272,7 +274,7 @@ Friend NotInheritable Class SerializationConverter
     Private _typeConverter As TypeConverter
     Private _properties As Dictionary(Of String, PropertyInfo)
     Private _propertiesRO As ReadOnlyCollection(Of PropertyInfo)
-    Private _generics As Type()
+    Private _generics As Type() = Type.EmptyTypes
 
     ''' <summary>Returns the readonly collection of properties of the serialized type.</summary>
     Public ReadOnly Property Properties As ReadOnlyCollection(Of PropertyInfo)
