@@ -186,17 +186,21 @@ Public Class MeteoWatcher6
             myReq = HttpWebRequest.Create(MyURI)
             ' ContentLength is -1 when the server sends no length. In that case the body is not
             ' read, and the readings on screen stay as they were.
-            If myReq.GetResponse().ContentLength > 0 Then
-                Dim receiveStream As StreamReader = New StreamReader(myReq.GetResponse().GetResponseStream())
-                Web_Status = receiveStream.ReadToEnd()
-                receiveStream.Close()
-            End If
+            ' The response is closed in every case, so its connection goes back for the next poll.
+            Using response As WebResponse = myReq.GetResponse()
+                If response.ContentLength > 0 Then
+                    Dim receiveStream As StreamReader = New StreamReader(response.GetResponseStream())
+                    Web_Status = receiveStream.ReadToEnd()
+                    receiveStream.Close()
+                End If
+            End Using
         Catch ex As Exception
 
+            ' Polling stays stopped until Save starts the timer again, and no tick comes while
+            ' the message is open.
+            Muestreo.Stop()
             MsgBox("Unable to connect with the server")
 
-            ' Polling stays stopped until Save starts the timer again.
-            Muestreo.Stop()
             ' With an interval of 1 ms, the next Start after Save polls almost at once. The tick
             ' then sets the interval back to 30 s.
             Muestreo.Interval = 1
@@ -278,6 +282,8 @@ Public Class MeteoWatcher6
     End Sub
 
     Private Sub PanelCabecera_MouseMove(sender As Object, e As MouseEventArgs) Handles PanelCabecera.MouseMove
+        ' Only a move with the left button held drags the window.
+        If e.Button <> MouseButtons.Left Then Exit Sub
 
         ReleaseCapture()
         ' &H112 is WM_SYSCOMMAND and 61458 is &HF012, SC_MOVE plus 2. The form has no border, so
