@@ -95,6 +95,16 @@ Public Class ClientFormTests
 
         Assert.Equal("", form.bxTemp.Text)
         Assert.Empty(_run.Messages)
+
+        ' Each unread answer is closed, so later polls still get through.
+        For poll As Integer = 1 To 3
+            form.Muestreo.Interval = 1
+            _run.PumpUntil(Function() form.Muestreo.Interval = 30000)
+        Next
+        _server.WithLength = True
+        form.Muestreo.Interval = 1
+        _run.PumpUntil(Function() form.bxTemp.Text = "4.5")
+        Assert.Empty(_run.Messages)
     End Sub
 
     <Fact>

@@ -54,7 +54,7 @@ End Class
 
 ''' <summary>
 ''' Creates and shows the main form as My.Application's default instance does, closes each
-''' message box it shows and keeps its text.
+''' message box it shows and keeps its text, marked when polling still runs behind it.
 ''' </summary>
 Friend Class RunningForm
     Implements IDisposable
@@ -95,7 +95,7 @@ Friend Class RunningForm
         For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Dim text As FieldInfo = open.GetType().GetField("msgbox_text", Flags)
             If text IsNot Nothing Then
-                Messages.Add(CStr(text.GetValue(open)))
+                Messages.Add(CStr(text.GetValue(open)) & If(Form.Muestreo.Enabled, " (while polling)", ""))
                 open.Close()
             End If
         Next

@@ -20,6 +20,7 @@ Public Class JsonSerializerTests
         Public Property Count As Integer
         Public Property Temperature As Double
         Public Property Raining As Boolean
+        Public Property Letter As Char
         Public Property Taken As Date
         Public Property Sky As Sky
         Public Property Station As Station
@@ -35,7 +36,7 @@ Public Class JsonSerializerTests
     End Class
 
     Private Shared Function Sample() As Reading
-        Dim r As New Reading With {.Text = "a""b/c" & vbCrLf & vbTab & "\", .Count = -42, .Temperature = 21.25, .Raining = True,
+        Dim r As New Reading With {.Text = "a""b/c" & vbCrLf & vbTab & "\", .Count = -42, .Temperature = 21.25, .Raining = True, .Letter = "q"c,
             .Taken = New Date(2026, 12, 16, 8, 30, 15, 250, DateTimeKind.Local), .Sky = Sky.Cloudy,
             .Station = New Station With {.Name = "roof", .Level = 3}, .Secret = "hidden"}
         r.Stations.Add(New Station With {.Name = "north", .Level = 1})
@@ -65,6 +66,7 @@ Public Class JsonSerializerTests
     Public Sub SerializeThenEachDeserializeFormReadsEveryKindBack()
         Dim json As String = _serializer.Serialize(Sample())
 
+        Assert.Contains("""letter"":""q""", json)
         AssertSame(Sample(), _serializer.Deserialize(Of Reading)(json))
         Dim target As New Reading
         _serializer.Deserialize(json, target)
@@ -81,6 +83,32 @@ Public Class JsonSerializerTests
         Assert.Equal("t", r.Text)
         Assert.Equal("n", r.Station.Name)
         Assert.Equal(Sky.Clear, r.Sky)
+    End Sub
+
+    <Fact>
+    Public Sub StringsDecodeUnicodeEscapesAndKeepEmptyText()
+        Dim r As New Reading With {.Text = "old"}
+        _serializer.Deserialize("{""text"": """", ""tags"": [""caf\u00e9 \u20AC"", """", ""x""]}", r)
+
+        Assert.Equal("", r.Text)
+        Assert.Equal({"caf" & ChrW(&HE9) & " " & ChrW(&H20AC), "", "x"}, r.Tags)
+    End Sub
+
+    <System.ComponentModel.TypeConverter(GetType(System.ComponentModel.TypeConverter))>
+    Public Class Place
+        Public Overrides Function ToString() As String
+            Return "roof"
+        End Function
+    End Class
+
+    <JsonSerialization(JsonSerializationTypes.PublicProperties)>
+    Public Class Spot
+        Public Property Place As New Place
+    End Class
+
+    <Fact>
+    Public Sub AClassWithOnlyATypeConverterIsWrittenThroughIt()
+        Assert.Equal("{""place"":""roof""}", _serializer.Serialize(New Spot))
     End Sub
 
     <Fact>
@@ -104,9 +132,12 @@ Public Class JsonSerializerTests
     End Sub
 
     <Fact>
-    Public Sub MaximumDepthStopsNestedObjectsAndZeroMeansNoLimit()
+    Public Sub MaximumDepthStopsNestedObjectsBothWaysAndZeroMeansNoLimit()
         Dim serializer As New JsonSerializer With {.MaximumDepth = 1}
         Assert.Throws(Of InvalidOperationException)(Function() serializer.Serialize(Sample()))
+
+        Dim e = Assert.Throws(Of FormatException)(Sub() serializer.Deserialize(Of Reading)("{""station"": {""name"": ""n""}}"))
+        Assert.EndsWith("at index 13.", e.Message)
 
         serializer.MaximumDepth = 0
         Assert.Contains("""name"":""roof""", serializer.Serialize(Sample()))
