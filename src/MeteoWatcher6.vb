@@ -8,7 +8,7 @@ Public Class MeteoWatcher6
     Private Const version As String = "6.0.3"
     Private Const Depuracion As Boolean = False 'Salva ficheros CSV y LOG
 
-    Dim j As New JsonSerializer()
+    Dim serializer As New JsonSerializer()
 
     Private Declare Sub ReleaseCapture Lib "user32.DLL" ()
     Private Declare Sub SendMessage Lib "user32.DLL" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer)
@@ -210,7 +210,7 @@ Public Class MeteoWatcher6
         End Try
 
         If (Web_Status = "") = False Then
-            trama = j.Deserialize(Of Json_Trama)(Web_Status)
+            trama = serializer.Deserialize(Of Json_Trama)(Web_Status)
 
             bxDia.Clear()
             bxDia.AppendText(trama.Date_Now)
