@@ -100,9 +100,7 @@ Public Class MeteoWatcher6
         Directory.CreateDirectory(Path)
         '-- Carga la configuración
 
-        Dim IniFile As New IniFile(CfgPath)
-
-        boxVersion.Text = "Remote Client 6.0.3"
+        boxVersion.Text = "Remote Client " + version
 
         bxServidor.Text = config_string("Server", "Name", "no_name")
         ' udPuerto only accepts 1 to 65535. A stored value outside that range throws when it is
@@ -148,7 +146,7 @@ Public Class MeteoWatcher6
             str = n
         End If
 
-        str = str.Replace(DirectCast(CultureInfo.CurrentCulture.NumberFormat, NumberFormatInfo).NumberDecimalSeparator, ".")
+        str = str.Replace(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
         Pd = str
     End Function
 
@@ -164,12 +162,12 @@ Public Class MeteoWatcher6
             str = n
         End If
 
-        str = str.Replace(DirectCast(CultureInfo.CurrentCulture.NumberFormat, NumberFormatInfo).NumberDecimalSeparator, ".")
+        str = str.Replace(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator, ".")
         Sd = str
     End Function
 
     Private Sub procesa_trama_telemetria(sender As Object, e As EventArgs) Handles Muestreo.Tick
-        Dim trama As New Json_Trama()
+        Dim trama As Json_Trama
 
         Dim myReq As HttpWebRequest ' Example: Requesting the HttpWebRequest instance.
         Dim ADD As String = "http://" + bxServidor.Text + ":" + udPuerto.Value.ToString + "/"
@@ -209,7 +207,7 @@ Public Class MeteoWatcher6
             Exit Sub
         End Try
 
-        If (Web_Status = "") = False Then
+        If Web_Status <> "" Then
             trama = serializer.Deserialize(Of Json_Trama)(Web_Status)
 
             bxDia.Clear()
