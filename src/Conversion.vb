@@ -17,7 +17,7 @@ Friend NotInheritable Class Conversion
     ' ===== TO STRING =====
     ''' <summary>ISO8601 Date format [yyyy-MM-ddTHH:mm:ss.fff+hh:mm]</summary>
     <EditorBrowsable(EditorBrowsableState.Advanced)> _
-    Public Const IEC8601DateFormat As String = "{0:yyyy-MM-ddTHH:mm:ss.fff}{1:+00;-00}:{2:00}"
+    Public Const ISO8601DateFormat As String = "{0:yyyy-MM-ddTHH:mm:ss.fff}{1:+00;-00}:{2:00}"
 
     ' ===== TO TYPE =====
 
@@ -26,14 +26,14 @@ Friend NotInheritable Class Conversion
         ' Any number other than zero counts as true, and so does "true" in any case. Empty,
         ' Nothing and other text give False.
         If value Is Nothing OrElse String.IsNullOrEmpty(value) Then Return False
-        Dim mLong As Double
-        If Not (Double.TryParse(value, mLong)) Then
+        Dim mDouble As Double
+        If Not (Double.TryParse(value, mDouble)) Then
             If (String.Equals(value, Boolean.TrueString, StringComparison.OrdinalIgnoreCase)) Then
                 Return True
             End If
             Return False
         End If
-        Return (mLong <> 0)
+        Return (mDouble <> 0)
     End Function
 
     ''' <summary>
@@ -139,12 +139,12 @@ Friend NotInheritable Class Conversion
     ''' </summary>
     <DebuggerStepThrough()> _
     Public Shared Function FromDate(value As DateTime) As String
-        Dim tOffetMinutes As Int32 = CInt(value.Subtract(value.ToUniversalTime).TotalMinutes)
+        Dim tOffsetMinutes As Int32 = CInt(value.Subtract(value.ToUniversalTime).TotalMinutes)
         ' Integer division truncates toward zero and Mod keeps the sign. Example: 330 minutes
         ' gives "+05:30", and -210 gives -3 and 30, so "-03:30".
-        Dim tH As Int32 = tOffetMinutes \ 60
-        Dim tM As Int32 = Math.Abs(tOffetMinutes Mod 60)
-        Return String.Format(CultureInfo.InvariantCulture, Conversion.IEC8601DateFormat, value, tH, tM)
+        Dim tH As Int32 = tOffsetMinutes \ 60
+        Dim tM As Int32 = Math.Abs(tOffsetMinutes Mod 60)
+        Return String.Format(CultureInfo.InvariantCulture, Conversion.ISO8601DateFormat, value, tH, tM)
     End Function
 
     Private Shared DefaultDate As Date = New DateTime(2000, 1, 1, 0, 0, 0, 0, DateTimeKind.Utc)
