@@ -356,44 +356,44 @@ Friend NotInheritable Class SerializationConverter
             ' this default for them.
             Me._defaultObject = Activator.CreateInstance(t)
             If (t Is Types.Boolean) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToBoolean(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToBoolean(value)
                                            End Function
             ElseIf (t Is Types.Byte) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToByte(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToByte(value)
                                            End Function
             ElseIf (t Is Types.UInt16) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToUInt16(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToUInt16(value)
                                            End Function
             ElseIf (t Is Types.UInt32) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToUInt32(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToUInt32(value)
                                            End Function
             ElseIf (t Is Types.UInt64) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToUInt64(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToUInt64(value)
                                            End Function
             ElseIf (t Is Types.Int16) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToShort(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToShort(value)
                                            End Function
             ElseIf (t Is Types.Int32) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToInteger(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToInteger(value)
                                            End Function
             ElseIf (t Is Types.Int64) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToLong(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToLong(value)
                                            End Function
             ElseIf (t Is Types.Single) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToSingle(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToSingle(value)
                                            End Function
             ElseIf (t Is Types.Double) Then
-                Me._stringToTypeDelegate = Function(a0 As String) As Object
-                                               Return Conversion.ToDouble(a0)
+                Me._stringToTypeDelegate = Function(value As String) As Object
+                                               Return Conversion.ToDouble(value)
                                            End Function
             End If
         ElseIf (t.IsValueType And Not (t.IsPrimitive) And Not (t.IsEnum)) Then
